@@ -28,7 +28,7 @@ Public Class SignTests
         End Using
     End Sub
 
-    ' Signs a file holding the given bytes through the "Sign message" button; gives the message shown.
+    ' Writes an odd-length file holding 00 D8, signs it through the "Sign message" button; gives the message shown.
     Private Shared Function Sign(ByVal source As String, ByVal ParamArray answers() As Action(Of Form)) As String
         Dim shown As String = Nothing
         IO.File.WriteAllBytes(source, New Byte() {0, &HD8, &H41})

@@ -13,8 +13,9 @@ Public Class SignedData
     Public Function Sign(ByVal Signer As Signer, ByVal Detached As Boolean) As String
         Dim bytes(Content.Length * 2 - 1) As Byte
         For i As Integer = 0 To Content.Length - 1
-            bytes(2 * i) = CByte(AscW(Content(i)) And &HFF)
-            bytes(2 * i + 1) = CByte(AscW(Content(i)) >> 8)
+            Dim code As Integer = AscW(Content(i))
+            bytes(2 * i) = CByte(code And &HFF)
+            bytes(2 * i + 1) = CByte(code >> 8)
         Next
         Dim message As New SignedCms(New ContentInfo(bytes), Detached)
         message.ComputeSignature(New CmsSigner(Signer.Certificate))
