@@ -33,7 +33,7 @@ Public Class Form1
 
         Dim RawBytes() As Byte
         Dim Removed As String
-        Dim DetachedSignature As Object
+        Dim SignedMessage As Object
         Dim SignedBytes() As Byte
         Dim Certs As CAPICOM.Certificates
         Dim Certstmp As CAPICOM.Certificates
@@ -80,11 +80,11 @@ Public Class Form1
         SignedData.Content = Removed
 
         ' False asks for a non-detached signature, so the content is embedded in the message.
-        DetachedSignature = SignedData.Sign(Signer, False)
+        SignedMessage = SignedData.Sign(Signer, False)
 
         ' Sign returns Base64 text by default, and decoding it means the file gets the binary
         ' message.
-        SignedBytes = Convert.FromBase64String(DetachedSignature)
+        SignedBytes = Convert.FromBase64String(SignedMessage)
 
         My.Computer.FileSystem.WriteAllBytes(DestFile, SignedBytes, False)
 
