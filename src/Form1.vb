@@ -32,7 +32,6 @@ Public Class Form1
     Private Sub sign(ByVal SrcFile As String, ByVal DestFile As String)
 
         Dim RawBytes() As Byte
-        Dim Removed As String
         Dim SignedMessage As Object
         Dim SignedBytes() As Byte
         Dim Certs As CAPICOM.Certificates
@@ -76,8 +75,7 @@ Public Class Form1
         Signer.Certificate = Certstmp.Item(1)
         SignedData = New CAPICOM.SignedData
         Utilities = New CAPICOM.Utilities
-        Removed = Utilities.ByteArrayToBinaryString(RawBytes)
-        SignedData.Content = Removed
+        SignedData.Content = Utilities.ByteArrayToBinaryString(RawBytes)
 
         ' False asks for a non-detached signature, so the content is embedded in the message.
         SignedMessage = SignedData.Sign(Signer, False)
